@@ -52,12 +52,14 @@ Public Class Form1Tests
         Assert.True(condition(), "Timed out; the text box shows " & Text)
     End Sub
 
-    ' The stand-in receives no more lines.
-    Private Sub AssertPollingStopped()
+    ' The stand-in receives no more lines, and the port was closed, so Start opens it again.
+    Private Sub AssertStoppedAndClosed()
         Dim lines = Received.Count
         Threading.Thread.Sleep(300)
         Application.DoEvents()
         Assert.Equal(lines, Received.Count)
+        Click("Button1")
+        WaitFor(Function() Received.Count > lines)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -111,8 +113,7 @@ Public Class Form1Tests
     Public Sub NoAnswerStopsPollingAndClosesThePort()
         StartPolling("COM6", "-", "32,7F")
         WaitFor(Function() Text = "Read Line Error!")
-        AssertPollingStopped()
-        Click("Button1")
+        AssertStoppedAndClosed()
         WaitFor(Function() Text = "32,7F (50 ,127)")
     End Sub
 
@@ -120,7 +121,7 @@ Public Class Form1Tests
     Public Sub AReplyTooShortToParseStopsPolling()
         StartPolling("COM7", "OK/12")
         WaitFor(Function() Text = "Read Data Error!")
-        AssertPollingStopped()
+        AssertStoppedAndClosed()
     End Sub
 
     <Fact>
@@ -140,9 +141,9 @@ Public Class Form1Tests
         Dim cross As New Point(CInt(panel.Left + panel.Width * 0.5), CInt(panel.Bottom - panel.Height * 0.25))
         Assert.Equal(Color.Red.ToArgb(), PixelAt(cross).ToArgb())
         Click("Button2")
-        AssertPollingStopped()
         Assert.Equal("32,19 (50 ,25 )", Text)
         Assert.Equal(Color.Black.ToArgb(), PixelAt(cross).ToArgb())
+        AssertStoppedAndClosed()
     End Sub
 
     Private Function PixelAt(point As Point) As Color
